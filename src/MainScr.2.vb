@@ -469,7 +469,7 @@ Partial Public Class MainScr
             ' match. A path shorter than that makes Mid raise an error, which the Catch shows.
             p_CheckExp = Mid(vp_AppPath.Text, Len(vp_AppPath.Text) - 11, 12)
             If vp_WhatProgram = "JalnoLor 2013" Then
-                p_CheckExp = Mid(vp_AppPath.Text, Len(vp_AppPath.Text) - 12, 13)
+                p_CheckExp = Mid(vp_AppPath.Text, Len(vp_AppPath.Text) - 11, 12)
             End If
             If p_CheckExp = "ProServe.exe" Or p_CheckExp = "PROSERVE.EXE" Or p_CheckExp = "ProFrame.exe" Or p_CheckExp = "PROFRAME.EXE" Or p_CheckExp = "JalnoLor.exe" Or p_CheckExp = "JALNOLOR.EXE" Then
                 ' A valid application enables the shortcut and locks the server search; any other

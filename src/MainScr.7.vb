@@ -18,10 +18,11 @@ Partial Public Class MainScr
             Dim FileLen As Short = 0
             Dim intRc As Short = 0
             FileLen = Len(Trim(strDir))
-            ' Cuts characters off the end until the last one is a backslash, keeping the
-            ' separator: "C:\Bak\db.txt" becomes "C:\Bak\". At most 101 characters are removed.
+            ' Cuts characters off the end until the last one is the platform's folder separator
+            ' ("\" on Windows, "/" under Mono), keeping the separator: "C:\Bak\db.txt" becomes
+            ' "C:\Bak\". At most 101 characters are removed.
             Do
-                If Mid(strDir, FileLen - intRc, 1) = "\" Then
+                If Mid(strDir, FileLen - intRc, 1) = IO.Path.DirectorySeparatorChar Then
                     Exit Do
                 End If
                 ' The index above counts from the original length, which stays correct because

@@ -57,9 +57,11 @@ Partial Public Class MainScr
         'C:\SetConfig\SetConfig.exe\
         Me.v_cCurtAppPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)   'Get Path\App.ConfigFile
         Dim m_Len As Int16 = Len(Trim(v_cCurtAppPath))
-        ' CodeBase is a file URI, so GetDirectoryName returns it as "file:\C:\SetConfig"; dropping
-        ' the first six characters leaves "C:\SetConfig" (18 characters, Mid from 7 for 12).
-        v_cCurtAppPath = Mid(v_cCurtAppPath, 7, m_Len - 6)
+        ' CodeBase is a file URI, so GetDirectoryName returns it as "file:\C:\SetConfig" on Windows
+        ' and as "file:/srv/app" under Mono; dropping "file:\" (six characters) or "file:" (five)
+        ' leaves the absolute folder, "C:\SetConfig" or "/srv/app".
+        Dim m_Cut As Int16 = If(System.IO.Path.DirectorySeparatorChar = "\"c, 6, 5)
+        v_cCurtAppPath = Mid(v_cCurtAppPath, m_Cut + 1, m_Len - m_Cut)
         vp_LoadDrive = Trim(v_cCurtAppPath) 'c;  SetConfig\SetConfig.exe
 
         ' This must run before IsThisServer, because the file names checked there depend on
@@ -122,7 +124,7 @@ Partial Public Class MainScr
                 ' default "ProServe 2011".
                 If Trim(v_Line) = "ProServe 2012" Then Me.vp_WhatProgram = "ProServe 2012"
                 If Trim(v_Line) = "ProFrame 2015" Then Me.vp_WhatProgram = "ProFrame 2015"
-                If Trim(v_Line) = "UniqueInc 2013" Then Me.vp_WhatProgram = "UniqueInc 2013"
+                If Trim(v_Line) = "JalnoLor 2013" Then Me.vp_WhatProgram = "JalnoLor 2013"
                 ' The second line of the file, whatever it holds, becomes the catalog prefix; a
                 ' file with one line leaves the prefix at "z".
                 If i = 1 Then
@@ -139,7 +141,7 @@ Partial Public Class MainScr
         ' The customer .mdf file in the install folder marks this machine as the database server.
         Dim vLoad_This As String = Me.vp_LoadDrive & "\ProServeCustomer.mdf"
         If Me.vp_WhatProgram = "ProFrame 2015" Then vLoad_This = Me.vp_LoadDrive & "\ProFrameCustomer.mdf"
-        If Me.vp_WhatProgram = "UniqueInc 2013" Then vLoad_This = Me.vp_LoadDrive & "\UniqueIncCustomer.mdf"
+        If Me.vp_WhatProgram = "JalnoLor 2013" Then vLoad_This = Me.vp_LoadDrive & "\JalnoLorCustomer.mdf"
         If Not My.Computer.FileSystem.FileExists(vLoad_This) Then
             Me.vp_IsThisServer = False
         End If
@@ -147,7 +149,7 @@ Partial Public Class MainScr
         ' The program's .exe.Config file marks this machine as having the client installed.
         vLoad_This = Me.vp_LoadDrive & "\ProServe.exe.Config"
         If Me.vp_WhatProgram = "ProFrame 2015" Then vLoad_This = Me.vp_LoadDrive & "\ProFrame.exe.Config"
-        If Me.vp_WhatProgram = "UniqueInc 2013" Then vLoad_This = Me.vp_LoadDrive & "\UniqueInc.exe.Config"
+        If Me.vp_WhatProgram = "JalnoLor 2013" Then vLoad_This = Me.vp_LoadDrive & "\JalnoLor.exe.Config"
         If Not My.Computer.FileSystem.FileExists(vLoad_This) Then
             Me.vp_IsThisClientApp = False
         End If
