@@ -21,7 +21,8 @@ Public NotInheritable Class Driver
     Public ReadOnly Seen As New List(Of String)
     Private ReadOnly m_Before As New HashSet(Of String)(Directory.GetFileSystemEntries(AppFolder))
     Private ReadOnly m_Answers As New Queue(Of String)
-    Private ReadOnly m_Answered As New HashSet(Of Form)
+    ' How many ticks each dialog has been seen; it is answered on its second, once it is up.
+    Private ReadOnly m_Ticks As New Dictionary(Of Form, Integer)
     Private m_Unexpected As String
 
     Shared Sub New()
@@ -153,7 +154,9 @@ Public NotInheritable Class Driver
 
     Private Sub Answer(ByVal sender As Object, ByVal e As EventArgs)
         For Each dialog As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If dialog Is Form OrElse Not dialog.Visible OrElse Not m_Answered.Add(dialog) Then Continue For
+            If dialog Is Form OrElse Not dialog.Visible Then Continue For
+            m_Ticks(dialog) = If(m_Ticks.ContainsKey(dialog), m_Ticks(dialog), 0) + 1
+            If m_Ticks(dialog) <> 2 Then Continue For
             Dim field As FieldInfo = dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             Dim message As String = If(field IsNot Nothing, CStr(field.GetValue(dialog)), String.Join(" ", dialog.Controls.OfType(Of Label)().Select(Function(l) l.Text)))
             Seen.Add(dialog.Text & ": " & message)
@@ -169,7 +172,7 @@ Public NotInheritable Class Driver
                 dialog.Controls.OfType(Of TextBox)().Single().Text = answer.Substring(1)
                 answer = "OK"
             ElseIf answer.StartsWith("/") Then
-                dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox)).Text = answer
+                dialog.Controls.OfType(Of ComboBox)().Single(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = answer
                 answer = "Open"
             End If
             buttons.First(Function(b) b.Text.Replace("&", "") = answer).PerformClick()
