@@ -110,8 +110,9 @@ Public NotInheritable Class Driver
         Return Query(master, "SELECT name, data_file, log_file FROM databases ORDER BY rowid")
     End Function
 
-    ' Opens the window as the program does and lets it load.
+    ' Opens the window as the program does (again: closing the one before) and lets it load.
     Public Sub Start()
+        If Form IsNot Nothing Then Form.Dispose()
         Form = New MainScr()
         Form.Show()
         Application.DoEvents()
