@@ -3,7 +3,7 @@ Public Class CatalogTests
 
     ' The server install of a product ("name year|prefix"; Load needs the client config too),
     ' started and loaded against SQLTEST.
-    Private Shared Sub LoadServer(ByVal d As Driver, ByVal progId As String, ByVal customer As String)
+    Friend Shared Sub LoadServer(ByVal d As Driver, ByVal progId As String, ByVal customer As String)
         d.Write("ProgID.txt", progId.Split("|"c))
         d.Write(progId.Split(" "c)(0) & ".exe.Config", "<configuration />")
         d.Catalog(customer)
@@ -17,7 +17,7 @@ Public Class CatalogTests
         d.Click("CmdLoad", "Yes", "OK")
     End Sub
 
-    Private Shared Function Names(ByVal d As Driver, Optional ByVal instance As String = "SQLTEST") As String()
+    Friend Shared Function Names(ByVal d As Driver, Optional ByVal instance As String = "SQLTEST") As String()
         Return d.Attached(instance).Select(Function(row) row.Split("|"c)(0)).ToArray()
     End Function
 
@@ -190,6 +190,7 @@ Public Class CatalogTests
                        d.Catalog("ProFrameCustomer", Indexed("SalesCallTran"))
                        d.Catalog("ProFrameSystem", Indexed("Zipcode"))
                        d.Click("CmdSetCatalog", "Yes", "OK")
+                       Assert.False(d.Enabled("CmdSetTables"))
                        d.Click("CmdSetIndex", "=15", "Yes", "OK", "OK", "OK")
                        Assert.Equal("SetConfig: Customer Index Completed 2 of 6 (Tables 1 of 7)", d.Seen(d.Seen.Count - 3))
                        Assert.Equal({"PK_SalesCallTran|65"}, FillFactors("ProFrameCustomer"))

@@ -12,7 +12,8 @@ Public NotInheritable Class Driver
     Implements IDisposable
 
     Public Shared ReadOnly AppFolder As String = Path.GetDirectoryName(New Uri(GetType(MainScr).Assembly.CodeBase).LocalPath)
-    Public Const InstanceNames As String = "Software\Microsoft\Microsoft SQL Server\Instance Names\SQL"
+    ' As the program spells it: Mono keeps one open key for each spelling.
+    Public Const InstanceNames As String = "Software\Microsoft\Microsoft SQL Server\Instance Names\SQL\"
 
     ' A folder of the test's own: the SQL Server stand-in's instances, the desktop, backups.
     Public ReadOnly Work As String = Path.Combine(Path.GetTempPath(), "setconfig-test-" & Guid.NewGuid().ToString("N"))
@@ -25,8 +26,11 @@ Public NotInheritable Class Driver
     Private ReadOnly m_Ticks As New Dictionary(Of Form, Integer)
     Private m_Unexpected As String
 
+    ' Mono's registry for the tests, empty at the start of a run.
     Shared Sub New()
-        Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(Path.GetTempPath(), "setconfig-test-registry"))
+        Dim registryFolder As String = Path.Combine(Path.GetTempPath(), "setconfig-test-registry")
+        If Directory.Exists(registryFolder) Then Directory.Delete(registryFolder, True)
+        Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", registryFolder)
     End Sub
 
     ' Runs a test on a thread of its own, as the window's UI thread.
@@ -182,7 +186,9 @@ Public NotInheritable Class Driver
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If Form IsNot Nothing Then Form.Dispose()
-        Registry.LocalMachine.DeleteSubKeyTree("Software\Microsoft\Microsoft SQL Server", False)
+        Using key As RegistryKey = Registry.LocalMachine.CreateSubKey(InstanceNames)
+            Array.ForEach(key.GetValueNames(), AddressOf key.DeleteValue)
+        End Using
         For Each entry As String In Directory.GetFileSystemEntries(AppFolder)
             If m_Before.Contains(entry) Then Continue For
             If Directory.Exists(entry) Then Directory.Delete(entry, True) Else IO.File.Delete(entry)
