@@ -24,13 +24,19 @@ Public NotInheritable Class Driver
     Private ReadOnly m_Answers As New Queue(Of String)
     ' How many ticks each dialog has been seen; it is answered on its second, once it is up.
     Private ReadOnly m_Ticks As New Dictionary(Of Form, Integer)
+    Private ReadOnly m_Pressed As New Dictionary(Of Form, Button)
     Private m_Unexpected As String
 
-    ' Mono's registry for the tests, empty at the start of a run.
+    ' Mono's registry for the tests and the application folder, both cleared at the start of a run.
     Shared Sub New()
         Dim registryFolder As String = Path.Combine(Path.GetTempPath(), "setconfig-test-registry")
         If Directory.Exists(registryFolder) Then Directory.Delete(registryFolder, True)
         Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", registryFolder)
+        ' What an interrupted run left in the application folder.
+        For Each file As String In Directory.GetFiles(AppFolder).Where(Function(f) {".txt", ".mdf", ".ldf", ".Config"}.Any(Function(x) f.EndsWith(x, StringComparison.Ordinal)))
+            IO.File.Delete(file)
+        Next
+        If Directory.Exists(Path.Combine(AppFolder, "ProServeWeb")) Then Directory.Delete(Path.Combine(AppFolder, "ProServeWeb"), True)
     End Sub
 
     ' Runs a test on a thread of its own, as the window's UI thread.
@@ -160,27 +166,37 @@ Public NotInheritable Class Driver
     Private Sub Answer(ByVal sender As Object, ByVal e As EventArgs)
         For Each dialog As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If dialog Is Form OrElse Not dialog.Visible Then Continue For
-            m_Ticks(dialog) = If(m_Ticks.ContainsKey(dialog), m_Ticks(dialog), 0) + 1
-            If m_Ticks(dialog) <> 2 Then Continue For
-            Dim field As FieldInfo = dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-            Dim message As String = If(field IsNot Nothing, CStr(field.GetValue(dialog)), String.Join(" ", dialog.Controls.OfType(Of Label)().Select(Function(l) l.Text)))
-            Seen.Add(dialog.Text & ": " & message)
+            Dim ticks As Integer = If(m_Ticks.ContainsKey(dialog), m_Ticks(dialog), 0) + 1
+            m_Ticks(dialog) = ticks
             Dim buttons As List(Of Button) = dialog.Controls.OfType(Of Button)().ToList()
-            Dim answer As String
-            If m_Answers.Count > 0 Then
-                answer = m_Answers.Dequeue()
-            Else
-                m_Unexpected = Seen.Last()
-                answer = buttons.Last().Text
+            If ticks = 2 Then
+                Dim field As FieldInfo = dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                Dim message As String = If(field IsNot Nothing, CStr(field.GetValue(dialog)), String.Join(" ", dialog.Controls.OfType(Of Label)().Select(Function(l) l.Text)))
+                Seen.Add(dialog.Text & ": " & message)
+                Dim answer As String
+                If m_Answers.Count > 0 Then
+                    answer = m_Answers.Dequeue()
+                Else
+                    m_Unexpected = Seen.Last()
+                    answer = buttons.Last().Text
+                End If
+                If answer.StartsWith("=") Then
+                    dialog.Controls.OfType(Of TextBox)().Single().Text = answer.Substring(1)
+                    answer = "OK"
+                ElseIf answer.StartsWith("/") Then
+                    dialog.Controls.OfType(Of ComboBox)().Single(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = answer
+                    answer = "Open"
+                End If
+                m_Pressed(dialog) = buttons.First(Function(b) b.Text.Replace("&", "") = answer)
+            ElseIf ticks Mod 20 <> 2 Then
+                Continue For
+            ElseIf ticks > 300 Then
+                ' Still up after half a minute: the run fails instead of hanging.
+                m_Unexpected = "still open: " & dialog.Text
+                m_Pressed(dialog) = buttons.Last()
             End If
-            If answer.StartsWith("=") Then
-                dialog.Controls.OfType(Of TextBox)().Single().Text = answer.Substring(1)
-                answer = "OK"
-            ElseIf answer.StartsWith("/") Then
-                dialog.Controls.OfType(Of ComboBox)().Single(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = answer
-                answer = "Open"
-            End If
-            buttons.First(Function(b) b.Text.Replace("&", "") = answer).PerformClick()
+            ' Pressed again every two seconds while the dialog stays up.
+            m_Pressed(dialog).PerformClick()
         Next
     End Sub
 
