@@ -60,8 +60,7 @@ Partial Public Class MainScr
         ' CodeBase is a file URI, so GetDirectoryName returns it as "file:\C:\SetConfig" on Windows
         ' and as "file:/srv/app" under Mono; dropping "file:\" (six characters) or "file:" (five)
         ' leaves the absolute folder, "C:\SetConfig" or "/srv/app".
-        Dim m_Cut As Int16 = If(System.IO.Path.DirectorySeparatorChar = "\"c, 6, 5)
-        v_cCurtAppPath = Mid(v_cCurtAppPath, m_Cut + 1, m_Len - m_Cut)
+        v_cCurtAppPath = Mid(v_cCurtAppPath, If(System.IO.Path.DirectorySeparatorChar = "\"c, 7, 6), m_Len)
         vp_LoadDrive = Trim(v_cCurtAppPath) 'c;  SetConfig\SetConfig.exe
 
         ' This must run before IsThisServer, because the file names checked there depend on
