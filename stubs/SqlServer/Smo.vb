@@ -42,6 +42,7 @@ Namespace Global.Microsoft.SqlServer.Management.Smo
             For Each row As Object() In Rows(master, "SELECT name FROM databases WHERE data_file = @p0", data)
                 Throw New Exception("The process cannot access the file """ & files(0) & """ because it is being used by another process (database '" & row(0).ToString() & "').")
             Next
+            ' A data file that is no database fails here, as SQL Server fails on a file it cannot read.
             Rows(data, "SELECT count(*) FROM sqlite_master")
             If attachOptions = AttachOptions.RebuildLog Then
                 File.WriteAllBytes(log, New Byte() {})
