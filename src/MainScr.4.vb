@@ -1570,9 +1570,10 @@ Partial Public Class MainScr
                             Dim lModifyTable As Boolean
                             lModifyTable = False
                             Dim cTableOne As Smo.Table
-                            ' The Table object is built for the existing name. The column count
-                            ' read after Refresh decides whether anything is queued for Alter.
-                            cTableOne = New Smo.Table(cTab1, cTable)
+                            ' The Table object is the server's table of that name (a new, empty
+                            ' one when there is none). The column count read after Refresh
+                            ' decides whether anything is queued for Alter.
+                            cTableOne = If(cTab1.Tables(cTable), New Smo.Table(cTab1, cTable))
                             cTableOne.Refresh()
                             ' apDistribution gains c_closed only when it has exactly 10 columns.
                             ' Afterwards it has 11, so reruns add nothing. Adding a column to this
@@ -1613,7 +1614,7 @@ Partial Public Class MainScr
                             lModifyTable = False
                             Dim cTableOne As Smo.Table
                             Dim lColCount As Integer
-                            cTableOne = New Smo.Table(cTab1, cTable)
+                            cTableOne = If(cTab1.Tables(cTable), New Smo.Table(cTab1, cTable))
                             cTableOne.Refresh()
                             ' The column count is the only marker of Journal's layout. A second
                             ' run sees 15 and changes nothing. A table with 12, 13 or 14 columns,
@@ -1688,7 +1689,7 @@ Partial Public Class MainScr
                             lModifyTable = False
                             Dim cTableOne As Smo.Table
                             Dim lColCount As Integer
-                            cTableOne = New Smo.Table(cTab1, cTable)
+                            cTableOne = If(cTab1.Tables(cTable), New Smo.Table(cTab1, cTable))
                             cTableOne.Refresh()
                             lColCount = cTableOne.Columns.Count
                             ' Vendor follows the same rule with exactly 64 columns. The three

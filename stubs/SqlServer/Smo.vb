@@ -103,6 +103,16 @@ Namespace Global.Microsoft.SqlServer.Management.Smo
         Public Function Contains(ByVal name As String) As Boolean
             Return Rows(m_Database.DataFile, "SELECT 1 FROM sqlite_master WHERE type = 'table' AND name = @p0 COLLATE NOCASE", name).Count > 0
         End Function
+
+        ' The server's table of that name with its columns; Nothing when there is none.
+        Default Public ReadOnly Property Item(ByVal name As String) As Table
+            Get
+                If Not Contains(name) Then Return Nothing
+                Dim found As New Table(m_Database, name) With {.Existing = True}
+                found.Refresh()
+                Return found
+            End Get
+        End Property
     End Class
 
     Public Class Table
@@ -112,6 +122,9 @@ Namespace Global.Microsoft.SqlServer.Management.Smo
         Public ReadOnly Property Indexes As IndexCollection
         ' How many of Columns the data file already holds; Alter adds the rest.
         Private m_Stored As Integer
+        ' A table got from Database.Tables, or made by Create. One built with New is a table to be
+        ' created, whatever its name: Refresh reads nothing from the server for it.
+        Friend Existing As Boolean
 
         Public Sub New(ByVal parent As Database, ByVal name As String)
             Me.Parent = parent
@@ -120,6 +133,7 @@ Namespace Global.Microsoft.SqlServer.Management.Smo
         End Sub
 
         Public Sub Refresh()
+            If Not Existing Then Return
             Columns.Clear()
             For Each row As Object() In Rows(Parent.DataFile, "SELECT name, type, ""notnull"" FROM pragma_table_info(@p0)", Name)
                 Dim stored As New Column(Me, row(0).ToString())
@@ -138,6 +152,7 @@ Namespace Global.Microsoft.SqlServer.Management.Smo
             Next
             Run(Parent.DataFile, "CREATE TABLE " & Quote(Name) & " (" & String.Join(", ", definitions) & ")")
             m_Stored = Columns.Count
+            Existing = True
         End Sub
 
         Public Sub Alter()
