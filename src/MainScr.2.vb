@@ -526,15 +526,9 @@ Partial Public Class MainScr
             End If
         End If
 
-        ' Cleared here so the result message reflects only this run.
-        vp_SetCatalogError = False
-        CmdSetCatalog.Enabled = False
-        m_AttachOpts.Enabled = False
-        m_RebuildLogFiles.Enabled = False
-
         ' CmdSetConfig writes these same two fields into the connection strings when Windows
-        ' authentication is off. An empty answer or Cancel ends the click here, with the catalog
-        ' controls still disabled.
+        ' authentication is off. An empty answer or Cancel ends the click here, before the catalog
+        ' controls are disabled.
         If m_IsThisFullSql.CheckState = CheckState.Checked Then
             Dim Message, Title, DefaultValue As String
             Dim MyValue As Object
@@ -557,6 +551,12 @@ Partial Public Class MainScr
                 Exit Sub
             End If
         End If
+
+        ' Cleared here so the result message reflects only this run.
+        vp_SetCatalogError = False
+        CmdSetCatalog.Enabled = False
+        m_AttachOpts.Enabled = False
+        m_RebuildLogFiles.Enabled = False
 
         ' Each product has its own catalog routine, picked by the program name.
         If vp_WhatProgram = "ProServe 2012" Then

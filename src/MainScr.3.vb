@@ -459,9 +459,10 @@ Partial Public Class MainScr
                         ' index files when detaching.
                         sqlserver.DetachDatabase(cCatalog, False, False)
                         v_DatabaseExists = False
-                        ' "D" means detach only: nothing is copied or attached after the detach.
+                        ' "D" means detach only: nothing is copied or attached after the detach,
+                        ' and the connection is closed below.
                         If cDoWhat = "D" Then
-                            Exit Sub
+                            Exit Try
                         End If
                     End If
                 End If
@@ -622,19 +623,8 @@ Partial Public Class MainScr
             End If
         End If
 
-        vp_SetCatalogError = False
-        CmdSetCatalog.Enabled = False
-        m_AttachOpts.Enabled = False
-        m_RebuildLogFiles.Enabled = False
-        m_WinAuthen.Enabled = False
-        CmdSetConfig.Enabled = False
-        CmdSetTables.Enabled = False
-        m_SetCatalogHeader.Text = ""
-        m_ConfigureHeader.Text = ""
-        vp_TablesDone = False
-
         ' Credentials entered here replace any set through m_WinAuthen. An empty username or
-        ' password ends the run with the controls still disabled.
+        ' password ends the run before the controls are disabled.
         If m_IsThisFullSql.CheckState = CheckState.Checked Then
             Dim v_Dialog As String = "SQL Server Authentication Account Setup"
             Dim v_Prompt As String = "Enter Username: (default is sa)"
@@ -648,6 +638,17 @@ Partial Public Class MainScr
             vp_SqlPassword = Trim(v_Answer)
             If Len(vp_SqlPassword) = 0 Then Exit Sub
         End If
+
+        vp_SetCatalogError = False
+        CmdSetCatalog.Enabled = False
+        m_AttachOpts.Enabled = False
+        m_RebuildLogFiles.Enabled = False
+        m_WinAuthen.Enabled = False
+        CmdSetConfig.Enabled = False
+        CmdSetTables.Enabled = False
+        m_SetCatalogHeader.Text = ""
+        m_ConfigureHeader.Text = ""
+        vp_TablesDone = False
 
         ' do depending upon what program (ProServe or ProFrame or JalnoLor)
         If vp_WhatProgram = "ProServe 2012" Then

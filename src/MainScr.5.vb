@@ -69,6 +69,28 @@ Partial Public Class MainScr
             If v_ans = "No" Then Exit Sub
         End If
         '//------------------------------------------------------------ '// 
+        ' SQL Server Authentication -- re-setup vps
+        If Me.m_IsThisFullSql.CheckState = CheckState.Checked Then
+            ' With SQL Server authentication, the login is asked for on every run. ReIndexTables
+            ' applies vp_SqlUserName and vp_SqlPassword only while this box is checked.
+            Dim v_sqlTitle As String
+            v_sqlTitle = "SQL Server Authentication Account Setup"
+            Dim v_AnsUserName As String
+            Dim v_msgUsername As String = "Enter Username: (default is sa)"
+            v_AnsUserName = InputBox(v_msgUsername, v_sqlTitle, "sa")
+            vp_SqlUserName = Trim(v_AnsUserName)
+            ' Cancel or a blank answer ends the handler before any database is touched and
+            ' before the buttons are turned off.
+            If Len(vp_SqlUserName) = 0 Then Exit Sub
+
+            Dim v_AnsPW As String
+            Dim v_msgPassword As String = "Enter Password: (default is <sa-password>)"
+            v_AnsPW = InputBox(v_msgPassword, v_sqlTitle, "<sa-password>")
+            ' Trim drops leading and trailing spaces from the password as well as the username.
+            vp_SqlPassword = Trim(v_AnsPW)
+            If Len(vp_SqlPassword) = 0 Then Exit Sub
+        End If
+
         vp_SetCatalogError = False
         ' The rebuild below blocks the UI thread, so these buttons and options are turned off
         ' before it starts.
@@ -86,27 +108,6 @@ Partial Public Class MainScr
         Me.m_SetCatalogHeader.Text = ""
         Me.m_ConfigureHeader.Text = ""
         Me.m_SetUpdTablesHeader.Text = ""
-
-        ' SQL Server Authentication -- re-setup vps
-        If Me.m_IsThisFullSql.CheckState = CheckState.Checked Then
-            ' With SQL Server authentication, the login is asked for on every run. ReIndexTables
-            ' applies vp_SqlUserName and vp_SqlPassword only while this box is checked.
-            Dim v_sqlTitle As String
-            v_sqlTitle = "SQL Server Authentication Account Setup"
-            Dim v_AnsUserName As String
-            Dim v_msgUsername As String = "Enter Username: (default is sa)"
-            v_AnsUserName = InputBox(v_msgUsername, v_sqlTitle, "sa")
-            vp_SqlUserName = Trim(v_AnsUserName)
-            ' Cancel or a blank answer ends the handler before any database is touched.
-            If Len(vp_SqlUserName) = 0 Then Exit Sub
-
-            Dim v_AnsPW As String
-            Dim v_msgPassword As String = "Enter Password: (default is <sa-password>)"
-            v_AnsPW = InputBox(v_msgPassword, v_sqlTitle, "<sa-password>")
-            ' Trim drops leading and trailing spaces from the password as well as the username.
-            vp_SqlPassword = Trim(v_AnsPW)
-            If Len(vp_SqlPassword) = 0 Then Exit Sub
-        End If
 
         ' Only these two values start a rebuild. vp_SetCatalogError is false at this point, so
         ' with any other value the completed message follows.

@@ -548,6 +548,26 @@ Partial Public Class MainScr
             If v_ans = "No" Then Exit Sub
         End If
 
+        If m_IsThisFullSql.CheckState = CheckState.Checked Then
+            Dim title As String = "SQL Server Authentication Account Setup"
+            Dim msg As String = "Enter Username: (default is sa)"
+            Dim defaultValue As String = "sa"
+            Dim value As Object = InputBox(msg, title, defaultValue)
+            vp_SqlUserName = Trim(CStr(value))
+
+            ' An empty entry ends the click here, before the buttons below are disabled and the
+            ' header is set. Cancel on an InputBox also returns an empty string.
+            If Len(vp_SqlUserName) = 0 Then Exit Sub
+
+            msg = "Enter Password: (default is <password>)"
+            defaultValue = "<password>"
+            value = InputBox(msg, title, defaultValue)
+            vp_SqlPassword = Trim(CStr(value))
+
+            If Len(vp_SqlPassword) = 0 Then Exit Sub
+
+        End If
+
         ' Cleared here so that only errors from this run decide the result message below.
         vp_SetCatalogError = False
 
@@ -560,26 +580,6 @@ Partial Public Class MainScr
 
         m_SetBackUpHeader.Text = "SQL Backup in process... please wait..."
         m_SetBackUpHeader.Refresh()
-
-        If m_IsThisFullSql.CheckState = CheckState.Checked Then
-            Dim title As String = "SQL Server Authentication Account Setup"
-            Dim msg As String = "Enter Username: (default is sa)"
-            Dim defaultValue As String = "sa"
-            Dim value As Object = InputBox(msg, title, defaultValue)
-            vp_SqlUserName = Trim(CStr(value))
-
-            ' An empty entry ends the click here, after the buttons above were disabled and the
-            ' header was set. Cancel on an InputBox also returns an empty string.
-            If Len(vp_SqlUserName) = 0 Then Exit Sub
-
-            msg = "Enter Password: (default is <password>)"
-            defaultValue = "<password>"
-            value = InputBox(msg, title, defaultValue)
-            vp_SqlPassword = Trim(CStr(value))
-
-            If Len(vp_SqlPassword) = 0 Then Exit Sub
-
-        End If
 
 
         ' The set name is appended directly to the path text, so the backup path must end with a
@@ -647,17 +647,16 @@ Partial Public Class MainScr
             ' The settings file is rewritten only if it already exists. StreamWriter replaces its
             ' whole content with the three records that f_LoadSystemInfo reads back.
             If My.Computer.FileSystem.FileExists(strSysInfoFile) = True Then
-                Dim sw As New StreamWriter(strSysInfoFile)
-                ' Each record is key, tab, value, tab. The trailing tab ends the value for the
-                ' reader in f_LoadSystemInfo.
-                v_LineData = "Path1" + ControlChars.Tab + m_DefBackupPath.Text + ControlChars.Tab
-                sw.WriteLine(v_LineData)
-                v_LineData = "Date1" + ControlChars.Tab + v_CurDateTime + ControlChars.Tab
-                sw.WriteLine(v_LineData)
-                v_LineData = "End" + ControlChars.Tab + "End" + ControlChars.Tab
-                sw.WriteLine(v_LineData)
-                sw.Close()
-                sw.Dispose()
+                Using sw As New StreamWriter(strSysInfoFile)
+                    ' Each record is key, tab, value, tab. The trailing tab ends the value for the
+                    ' reader in f_LoadSystemInfo.
+                    v_LineData = "Path1" + ControlChars.Tab + m_DefBackupPath.Text + ControlChars.Tab
+                    sw.WriteLine(v_LineData)
+                    v_LineData = "Date1" + ControlChars.Tab + v_CurDateTime + ControlChars.Tab
+                    sw.WriteLine(v_LineData)
+                    v_LineData = "End" + ControlChars.Tab + "End" + ControlChars.Tab
+                    sw.WriteLine(v_LineData)
+                End Using
 
             End If
 
@@ -682,15 +681,14 @@ Partial Public Class MainScr
         ' A missing settings file is first created with the default backup path and a placeholder
         ' date, so the read below always finds a file.
         If My.Computer.FileSystem.FileExists(strSysInfoFile) = False Then
-            Dim sw As New StreamWriter(strSysInfoFile)
-            v_LineData = "Path1" + ControlChars.Tab + k_DefBackUpPath + ControlChars.Tab
-            sw.WriteLine(v_LineData)
-            v_LineData = "Date1" + ControlChars.Tab + "No Last Backup Date" + ControlChars.Tab
-            sw.WriteLine(v_LineData)
-            v_LineData = "End" + ControlChars.Tab + "End" + ControlChars.Tab
-            sw.WriteLine(v_LineData)
-            sw.Close()
-            sw.Dispose()
+            Using sw As New StreamWriter(strSysInfoFile)
+                v_LineData = "Path1" + ControlChars.Tab + k_DefBackUpPath + ControlChars.Tab
+                sw.WriteLine(v_LineData)
+                v_LineData = "Date1" + ControlChars.Tab + "No Last Backup Date" + ControlChars.Tab
+                sw.WriteLine(v_LineData)
+                v_LineData = "End" + ControlChars.Tab + "End" + ControlChars.Tab
+                sw.WriteLine(v_LineData)
+            End Using
 
         End If
 

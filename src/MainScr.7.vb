@@ -41,17 +41,16 @@ Partial Public Class MainScr
             strTmp = ""
             strEntry = ""
             If My.Computer.FileSystem.FileExists(strSysInfoFile) = False Then
-                Dim SysFile As New StreamWriter(strSysInfoFile)
-                ' Each entry is a key, a tab, the value and a trailing tab.
-                strEntry = "Path1" & vbTab & m_DefBackupPath.Text & vbTab
-                SysFile.WriteLine(strEntry)
-                strEntry = "Date1" & vbTab & "No Backup Date" & vbTab
-                SysFile.WriteLine(strEntry)
-                ' This line marks the end of the entries.
-                strTmp = "End" & vbTab & "End" & vbTab
-                SysFile.WriteLine(strTmp)
-                SysFile.Close()
-                SysFile.Dispose()
+                Using SysFile As New StreamWriter(strSysInfoFile)
+                    ' Each entry is a key, a tab, the value and a trailing tab.
+                    strEntry = "Path1" & vbTab & m_DefBackupPath.Text & vbTab
+                    SysFile.WriteLine(strEntry)
+                    strEntry = "Date1" & vbTab & "No Backup Date" & vbTab
+                    SysFile.WriteLine(strEntry)
+                    ' This line marks the end of the entries.
+                    strTmp = "End" & vbTab & "End" & vbTab
+                    SysFile.WriteLine(strTmp)
+                End Using
             End If
 
         End If

@@ -51,7 +51,7 @@ Partial Public Class MainScr
         Me.m_SetIndexHeader.Text = ""
         Me.m_SetBackUpHeader.Text = ""
         Me.m_SubHeader.Text = "..............Please Select the Load Button --->"
-        Me.v_ProductVersion = Trim(My.Application.Info.Version.Major.ToString) & "." & Trim(My.Application.Info.Version.Minor.ToString) & "." & Trim(My.Application.Info.Version.Build.ToString) & Trim(My.Application.Info.Version.Revision.ToString)
+        Me.v_ProductVersion = Trim(My.Application.Info.Version.Major.ToString) & "." & Trim(My.Application.Info.Version.Minor.ToString) & "." & Trim(My.Application.Info.Version.Build.ToString) & "." & Trim(My.Application.Info.Version.Revision.ToString)
         Me.m_MainCopyright.Text = "Version: " & Trim(Me.v_ProductVersion) & " Build: " & Trim(My.Application.Info.Trademark.ToString)
         Me.m_CopyRightNotice.Text = Trim(My.Application.Info.Copyright.ToString) & " - " & Trim(My.Application.Info.CompanyName.ToString)
         'C:\SetConfig\SetConfig.exe\
@@ -272,7 +272,7 @@ Partial Public Class MainScr
     End Sub
     Private Function Get_Local_Servers() As String()
         Me.vp_TotalServers = 0
-        Dim key As RegistryKey
+        Dim key As RegistryKey = Nothing
         Try
             key = My.Computer.Registry.LocalMachine.OpenSubKey("Software\Microsoft\Microsoft SQL Server\Instance Names\SQL\", False)
             If Not IsNothing(key) AndAlso key.ValueCount > 0 Then
@@ -281,6 +281,8 @@ Partial Public Class MainScr
             End If
         Catch ex As Exception
             MessageBox.Show("(2) " & ex.Message)
+        Finally
+            If Not IsNothing(key) Then key.Close()
         End Try
         Return Nothing
     End Function
@@ -357,6 +359,12 @@ Partial Public Class MainScr
         ' This is the name used when the scan finds nothing; a name found by the scan replaces it.
         svcMrSoftware = svc.Services("MSSQL$" & cSqlServer)
         If ssName2 <> "None" Then svcMrSoftware = svc.Services(ssName2)
+        ' No such service on this computer (a server found on the network, say): it is reported as
+        ' not running under the name looked for.
+        If svcMrSoftware Is Nothing Then
+            Me.vp_SqlServerNotRunning = "MSSQL$" & cSqlServer
+            Return False
+        End If
         ' The service name is recorded whether or not the service is running.
         Me.vp_SqlServerNotRunning = svcMrSoftware.Name
 

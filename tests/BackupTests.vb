@@ -61,6 +61,17 @@ Public Class BackupTests
     End Sub
 
     <Fact>
+    Public Sub Backup_AnEmptyLoginEndsTheClickWithBackupStillOffered()
+        Driver.Run(Sub(d)
+                       BackupFolder(d)
+                       CatalogTests.LoadServer(d, "ProServe 2012|z", "ProServeCustomer")
+                       CatalogTests.EmptyLogin(d, "CmdSetBackUp", "Yes")
+                       Assert.True(d.Enabled("CmdSetBackUp"))
+                       Assert.Equal("......OR Select the Backup Button --->", d.Text("m_SetBackUpHeader"))
+                   End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Backup_RotatesTheSetsCopiesTheCatalogsIntoSet1AndRecordsTheDate()
         Driver.Run(Sub(d)
                        Dim folder As String = BackupFolder(d)

@@ -12,6 +12,14 @@ Public Class CatalogTests
         d.Click("CmdLoad", "Yes", "OK")
     End Sub
 
+    ' Clicks the button with Full SQL checked, gives the answers, leaves the username empty, and
+    ' unchecks Full SQL again.
+    Friend Shared Sub EmptyLogin(ByVal d As Driver, ByVal button As String, ByVal ParamArray answers() As String)
+        DirectCast(d.Control("m_IsThisFullSql"), CheckBox).CheckState = CheckState.Checked
+        d.Click(button, answers.Concat({"="}).ToArray())
+        DirectCast(d.Control("m_IsThisFullSql"), CheckBox).CheckState = CheckState.Unchecked
+    End Sub
+
     Private Shared Sub Restart(ByVal d As Driver)
         d.Start()
         d.Click("CmdLoad", "Yes", "OK")
@@ -107,6 +115,10 @@ Public Class CatalogTests
                        Assert.StartsWith("Warning: The SQL Server - MSSQL$SQLTEST Service may NOT be Running...", d.Seen.Last())
                        Assert.Empty(d.Attached("SQLTEST"))
                        Assert.True(d.Enabled("CmdSetCatalog"))
+                       ' No such service on this computer at all.
+                       Directory.Delete(Path.Combine(d.Work, "sql", "SQLTEST"), True)
+                       d.Click("CmdSetCatalog", "Yes", "No")
+                       Assert.StartsWith("Warning: The SQL Server - MSSQL$SQLTEST Service may NOT be Running...", d.Seen.Last())
                    End Sub)
     End Sub
 
@@ -119,8 +131,6 @@ Public Class CatalogTests
                        d.Click("CmdSetCatalog", "Yes", "=")
                        Assert.Equal("SQL Server Authentication Account Setup: Enter Username: (default is sa)", d.Seen.Last())
                        Assert.Empty(d.Attached("MSSQLSERVER"))
-                       Restart(d)
-                       DirectCast(d.Control("m_IsThisFullSql"), CheckBox).CheckState = CheckState.Checked
                        d.Click("CmdSetCatalog", "Yes", "=sa", "=secret", "OK")
                        Assert.Equal({"z_ProServeCustomer"}, Names(d, "MSSQLSERVER"))
                        Assert.Empty(d.Attached("SQLTEST"))
@@ -136,6 +146,7 @@ Public Class CatalogTests
                        d.Catalog("ProServeInventory", "CREATE TABLE Vendor (" & Columns(64) & ")")
                        d.Catalog("GenLedger")
                        d.Click("CmdSetCatalog", "Yes", "OK")
+                       EmptyLogin(d, "CmdSetTables", "Yes")
                        d.Click("CmdSetTables", "Yes", "OK")
                        Assert.Equal("Message: Update Tables Completed Successful...", d.Seen.Last())
                        Dim count As Func(Of String, String, Integer) = Function(catalog, table) CInt(Driver.Query(Mdf(catalog), "SELECT count(*) FROM pragma_table_info(@p0)", table).Single())
@@ -174,6 +185,7 @@ Public Class CatalogTests
                        d.Catalog("ProServeOrders", Indexed("Master"), Indexed("DetailKit"))
                        d.Catalog("GenLedger", Indexed("Accounts"))
                        d.Click("CmdSetCatalog", "Yes", "OK")
+                       EmptyLogin(d, "CmdSetIndex", "=80", "Yes")
                        d.Click("CmdSetIndex", "=80", "Yes", "OK", "OK", "OK", "OK")
                        Assert.Equal({"SetConfig: Orders Index Completed 1 of 6 (Tables 2 of 6)", "SetConfig: Customer Index Completed 2 of 6 (Tables 0 of 5)",
                                      "SetConfig: GenLedger Index Completed 6 of 6 (Tables 1 of 3)", "Message: Rebuild Index Tables Completed Successful..."},

@@ -10,7 +10,7 @@ Public Class StartTests
                                     IO.File.ReadAllLines(Path.Combine(Driver.AppFolder, "SysInfo.txt")))
                        Assert.Equal("C:\ElmeTra\Backup\", d.Text("m_DefBackupPath"))
                        Assert.Equal("No Last Backup Date", d.Text("m_LastBackupDate"))
-                       Assert.Equal("Version: 1.0.00 Build: 2018.1", d.Text("m_MainCopyright"))
+                       Assert.Equal("Version: 1.0.0.0 Build: 2018.1", d.Text("m_MainCopyright"))
                        Assert.Equal("Copyright 2018 - ElmeTra Software", d.Text("m_CopyRightNotice"))
                        Assert.False(d.Enabled("CmdLoad"))
                        Assert.Equal("", d.Text("m_SubHeader"))
