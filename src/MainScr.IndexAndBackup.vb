@@ -53,21 +53,21 @@ Partial Public Class MainScr
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_FillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         vTb = "Invoice"
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_FillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         vTb = "Details"
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_FillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         vTb = "DetailKit"
@@ -76,28 +76,28 @@ Partial Public Class MainScr
                             ' Some tables are rebuilt with the default fill factor instead of
                             ' vp_FillFactor.
                             t.RebuildIndexes(vp_DefFillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         vTb = "Payment"
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_FillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         vTb = "Distribution"
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_FillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         vTb = "LostSales"
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_FillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
 
@@ -114,49 +114,49 @@ Partial Public Class MainScr
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_FillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         vTb = "ShipTo"
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_FillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         vTb = "History"
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_FillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         vTb = "CreditCard"
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_DefFillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         vTb = "Discount"
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_FillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         vTb = "SalesCallTran"
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_FillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         vTb = "SysDisc"
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_DefFillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         MsgBox("Customer Index Completed 2 of 6 (Tables " + vTCt.ToString("N0") + " of 7)")
@@ -169,21 +169,21 @@ Partial Public Class MainScr
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_DefFillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         vTb = "Catalog"
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_DefFillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         vTb = "TaxCodes"
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_DefFillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         MsgBox("System Index Completed 3 of 6 (Tables " + vTCt.ToString("N0") + " of 3)")
@@ -196,42 +196,42 @@ Partial Public Class MainScr
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_FillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         vTb = "Details"
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_FillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         vTb = "Inventory"
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_FillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         vTb = "Vendor"
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_DefFillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         vTb = "Adjust"
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_FillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         vTb = "BomKit"
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_DefFillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
 
@@ -245,42 +245,42 @@ Partial Public Class MainScr
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_FillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         vTb = "apDistribution"
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_FillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         vTb = "apRegister"
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_DefFillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         vTb = "Journal"
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_FillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         vTb = "apDetails"
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_FillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         vTb = "TrackOrder"
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_FillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
 
@@ -294,14 +294,14 @@ Partial Public Class MainScr
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_FillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         vTb = "PrdClosed"
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_FillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         ' Journal is also rebuilt in group G. Both groups do it when run against
@@ -310,7 +310,7 @@ Partial Public Class MainScr
                         If db.Tables.Contains(vTb) = True Then
                             Dim t As New Table(db, vTb)
                             t.RebuildIndexes(vp_FillFactor)
-                            vTCt = CShort(vTCt + 1)
+                            vTCt = vTCt + 1
                         End If
 
                         MsgBox("GenLedger Index Completed 6 of 6 (Tables " + vTCt.ToString("N0") + " of 3)")
@@ -343,30 +343,28 @@ Partial Public Class MainScr
         v_ans = "No"
 
         Dim v_Tit As String = "Question"
-        Dim s_MsgIcon As String = "nothing"
+        Dim v_MsgStyle As MsgBoxStyle
 
         ' Styles 1, 2, 4 and any other value make No the default button, so Enter answers No. Only
         ' 3 defaults to Yes.
         Select Case v_MsgIcon
             Case 1
                 v_Tit = "Warning"
-                ' The summed style is held as its numeric text and turned back into a MsgBoxStyle
-                ' by CType on the call below.
-                s_MsgIcon = MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.DefaultButton2
+                v_MsgStyle = MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.DefaultButton2
             Case 2
-                s_MsgIcon = MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2
+                v_MsgStyle = MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2
             Case 3
-                s_MsgIcon = MsgBoxStyle.YesNo + MsgBoxStyle.Question
+                v_MsgStyle = MsgBoxStyle.YesNo + MsgBoxStyle.Question
             Case 4
                 v_Tit = "Warning"
-                s_MsgIcon = MsgBoxStyle.YesNo + MsgBoxStyle.Exclamation + MsgBoxStyle.DefaultButton2
+                v_MsgStyle = MsgBoxStyle.YesNo + MsgBoxStyle.Exclamation + MsgBoxStyle.DefaultButton2
             Case Else
                 v_Tit = "Warning"
-                s_MsgIcon = MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.DefaultButton2
+                v_MsgStyle = MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.DefaultButton2
         End Select
 
 
-        Dim Response As Microsoft.VisualBasic.MsgBoxResult = MsgBox(v_Msg, CType(s_MsgIcon, MsgBoxStyle), v_Tit)
+        Dim Response As Microsoft.VisualBasic.MsgBoxResult = MsgBox(v_Msg, v_MsgStyle, v_Tit)
         If Response = MsgBoxResult.Yes Then   ' User chose Yes.
             v_ans = "Yes"
         End If
@@ -378,23 +376,23 @@ Partial Public Class MainScr
         v_ans = "No"
 
         Dim v_Tit As String = "Message"
-        Dim s_MsgIcon As String = "nothing"
+        Dim v_MsgStyle As MsgBoxStyle
 
         Select Case v_MsgIcon
             Case 1
-                s_MsgIcon = MsgBoxStyle.OkOnly + MsgBoxStyle.Critical
+                v_MsgStyle = MsgBoxStyle.OkOnly + MsgBoxStyle.Critical
             Case 2
-                s_MsgIcon = MsgBoxStyle.OkOnly + MsgBoxStyle.Question
+                v_MsgStyle = MsgBoxStyle.OkOnly + MsgBoxStyle.Question
             Case 3
-                s_MsgIcon = MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation
+                v_MsgStyle = MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation
             Case 4
-                s_MsgIcon = MsgBoxStyle.OkOnly + MsgBoxStyle.Information
+                v_MsgStyle = MsgBoxStyle.OkOnly + MsgBoxStyle.Information
             Case Else
-                s_MsgIcon = MsgBoxStyle.OkOnly + MsgBoxStyle.Critical
+                v_MsgStyle = MsgBoxStyle.OkOnly + MsgBoxStyle.Critical
         End Select
 
 
-        Dim Response As Microsoft.VisualBasic.MsgBoxResult = MsgBox(v_Msg, CType(s_MsgIcon, MsgBoxStyle), v_Tit)
+        Dim Response As Microsoft.VisualBasic.MsgBoxResult = MsgBox(v_Msg, v_MsgStyle, v_Tit)
         If Response = MsgBoxResult.Yes Then   ' User chose Yes.
             v_ans = "Yes"
         End If
@@ -553,7 +551,7 @@ Partial Public Class MainScr
             Dim msg As String = "Enter Username: (default is sa)"
             Dim defaultValue As String = "sa"
             Dim value As Object = InputBox(msg, title, defaultValue)
-            vp_SqlUserName = Trim(CStr(value))
+            vp_SqlUserName = Trim(value)
 
             ' An empty entry ends the click here, before the buttons below are disabled and the
             ' header is set. Cancel on an InputBox also returns an empty string.
@@ -562,7 +560,7 @@ Partial Public Class MainScr
             msg = "Enter Password: (default is <password>)"
             defaultValue = "<password>"
             value = InputBox(msg, title, defaultValue)
-            vp_SqlPassword = Trim(CStr(value))
+            vp_SqlPassword = Trim(value)
 
             If Len(vp_SqlPassword) = 0 Then Exit Sub
 
@@ -716,7 +714,7 @@ Partial Public Class MainScr
                 ' no tab becomes all key with an empty value.
                 For n As Integer = 1 To 600
                     If Mid(v_LineData, n, 1) = ControlChars.Tab Then
-                        v_TabCt = CShort(v_TabCt + 1)
+                        v_TabCt = v_TabCt + 1
                         If v_TabCt = 2 Then Exit For
                     End If
 

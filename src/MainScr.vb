@@ -52,8 +52,8 @@ Partial Public Class MainScr
         Me.m_SetBackUpHeader.Text = ""
         Me.m_SubHeader.Text = "..............Please Select the Load Button --->"
         Me.v_ProductVersion = Trim(My.Application.Info.Version.Major.ToString) & "." & Trim(My.Application.Info.Version.Minor.ToString) & "." & Trim(My.Application.Info.Version.Build.ToString) & "." & Trim(My.Application.Info.Version.Revision.ToString)
-        Me.m_MainCopyright.Text = "Version: " & Trim(Me.v_ProductVersion) & " Build: " & Trim(My.Application.Info.Trademark.ToString)
-        Me.m_CopyRightNotice.Text = Trim(My.Application.Info.Copyright.ToString) & " - " & Trim(My.Application.Info.CompanyName.ToString)
+        Me.m_MainCopyright.Text = "Version: " & Trim(Me.v_ProductVersion) & " Build: " & Trim(My.Application.Info.Trademark)
+        Me.m_CopyRightNotice.Text = Trim(My.Application.Info.Copyright) & " - " & Trim(My.Application.Info.CompanyName)
         'C:\SetConfig\SetConfig.exe\
         Me.v_cCurtAppPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)   'Get Path\App.ConfigFile
         Dim m_Len As Int16 = Len(Trim(v_cCurtAppPath))
@@ -72,7 +72,7 @@ Partial Public Class MainScr
         ' The path must be set before f_LoadSystemInfo is called.
         Me.strSysInfoFile = Me.vp_LoadDrive & "\SysInfo.txt"
         Me.f_LoadSystemInfo()
-        Me.m_ComputerNameTextBox.Text = System.Windows.Forms.SystemInformation.ComputerName.ToString
+        Me.m_ComputerNameTextBox.Text = System.Windows.Forms.SystemInformation.ComputerName
 
         ' Rows 0 to 19 start as empty strings, not Nothing.
         For x As Int16 = 0 To 19
