@@ -1,8 +1,5 @@
 Imports System.IO
 Partial Public Class MainScr
-    Inherits System.Windows.Forms.Form
-
-    'Required by the Windows Form Designer
 
     Private Sub CmdPathListTab_Click(sender As Object, e As EventArgs) Handles CmdPathListTab.Click
         Dim objBrowser As New OpenFileDialog

@@ -4,7 +4,6 @@ Imports Microsoft.Win32
 Imports System.Collections.Specialized
 Imports System.Data.SqlClient
 Partial Public Class MainScr
-    Inherits System.Windows.Forms.Form
 
 #Region "Declarations"
 
@@ -18,7 +17,6 @@ Partial Public Class MainScr
         Dim cInstanceName As String = vp_ArySqlServers(m_SqlServersComboBox.SelectedIndex, 1)
 
         m_SetCatalogHeader.Text = ""
-        Dim cX As Integer = 1
 
         m_SetCatalogHeader.Text = "Working - Setting Up SQL Catalogs..."
         If k_BackUpIsOn Then
@@ -175,7 +173,6 @@ Partial Public Class MainScr
         Dim cInstanceName As String = vp_ArySqlServers(m_SqlServersComboBox.SelectedIndex, 1)
 
         m_SetCatalogHeader.Text = ""
-        Dim cX As Integer = 1
 
         m_SetCatalogHeader.Text = "Working - Setting Up SQL Catalogs..."
         If k_BackUpIsOn Then
@@ -317,7 +314,6 @@ Partial Public Class MainScr
         Dim cInstanceName As String = vp_ArySqlServers(m_SqlServersComboBox.SelectedIndex, 1)
 
         m_SetCatalogHeader.Text = ""
-        Dim cX As Integer = 1
         m_SetCatalogHeader.Text = "Working - Setting Up SQL Catalogs..."
         m_SetCatalogHeader.Refresh()
 
@@ -689,7 +685,6 @@ Partial Public Class MainScr
         Dim cInstanceName As String = vp_ArySqlServers(m_SqlServersComboBox.SelectedIndex, 1)
 
         m_SetCatalogHeader.Text = ""
-        Dim cX As Integer = 1
         m_SetUpdTablesHeader.Text = "Working - Updating SQL Tables..."
         m_SetUpdTablesHeader.Refresh()
 

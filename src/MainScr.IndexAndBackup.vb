@@ -5,7 +5,6 @@ Imports Microsoft.SqlServer.Management.Smo
 Imports Microsoft.SqlServer.Management.Common
 
 Partial Public Class MainScr
-    Inherits Form
 
 
 
@@ -402,7 +401,6 @@ Partial Public Class MainScr
 
     Private Sub SetAttach_sp_Way(ByVal cCatalog As String, ByVal cStrData As String, ByVal cStrLog As String)
 
-        Dim cTimes As Integer = 1
 
 
         MsgBox("Inside spWay")
@@ -461,7 +459,6 @@ Partial Public Class MainScr
         m_SetCatalogHeader.Text = ""
         MsgBox(v_ComputerName + " - " + v_SqlServerName)
 
-        Dim cReattach As Boolean = True
         m_SetCatalogHeader.Text = "Working - Setting Up SQL Catalogs..."
         m_SetCatalogHeader.Refresh()
 
@@ -672,9 +669,7 @@ Partial Public Class MainScr
 
     Private Sub f_LoadSystemInfo()
         Dim v_LineData As String = ""
-        Dim v_FormatedLineData As String = ""
 
-        Dim v_CurDateTime As String = System.DateTime.Now.ToString("MM/dd/yyyy hh:mm tt")	' 	05/29/2010 03:45 PM
 
         ' A missing settings file is first created with the default backup path and a placeholder
         ' date, so the read below always finds a file.

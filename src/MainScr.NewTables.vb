@@ -9,7 +9,6 @@ Imports Microsoft.SqlServer.Management.Smo.Agent
 
 
 Partial Public Class MainScr
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Brings one catalog up to the expected table layout. Tables that are missing are created with

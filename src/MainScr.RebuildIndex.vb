@@ -9,7 +9,6 @@ Imports System.Data.DataTableReader
 Imports System.security
 Imports System.Security.Permissions
 Partial Public Class MainScr
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Runs the whole rebuild on the UI thread. It asks for a fill factor, gets confirmation,
@@ -147,7 +146,6 @@ Partial Public Class MainScr
         v_SqlServer = vp_ArySqlServers(Me.m_SqlServersComboBox.SelectedIndex, 0)
         v_Instance = vp_ArySqlServers(Me.m_SqlServersComboBox.SelectedIndex, 1)
         Me.m_SetCatalogHeader.Text = ""
-        Dim v_TabCnt As Integer = 1
         Me.m_SetIndexHeader.Text = "Rebuilding Index Tables..."
         Me.m_SetIndexHeader.Refresh()
 
@@ -548,7 +546,6 @@ Partial Public Class MainScr
         v_SqlServer = vp_ArySqlServers(Me.m_SqlServersComboBox.SelectedIndex, 0)
         v_Instance = vp_ArySqlServers(Me.m_SqlServersComboBox.SelectedIndex, 1)
         Me.m_SetCatalogHeader.Text = ""
-        Dim v_TabCnt As Integer = 1
         Me.m_SetIndexHeader.Text = "Rebuilding Index Tables..."
         Me.m_SetIndexHeader.Refresh()
 

@@ -1,7 +1,6 @@
 Imports System.IO
 
 Partial Public Class MainScr
-    Inherits System.Windows.Forms.Form
 
     Private Sub CmdSetConfig_Click(sender As Object, e As EventArgs) Handles CmdSetConfig.Click
 

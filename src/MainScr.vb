@@ -9,7 +9,6 @@ Imports System.IO
 Partial Public Class MainScr
     Inherits System.Windows.Forms.Form
 
-    Private vp_ComputerNanme As String = ""
     Private vp_ArySqlServers(20, 1) As String
     Private vp_TotalServers As Integer = 0
     Private v_ProductVersion As String = ""
@@ -37,6 +36,7 @@ Partial Public Class MainScr
     Private k_BackUpFileName As String = ""
     Private strSysInfoFile As String = ""
 
+    'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
     Public Sub New()
@@ -210,7 +210,6 @@ Partial Public Class MainScr
         ' The fallbacks run in order and only while no server has been found: registry Instance
         ' Names, then InstalledInstances, then an assumed local SQLEXPRESS.
         If Me.vp_TotalServers = 0 Then
-            Dim oInfo As New Devices.ComputerInfo
             Dim sPlatforn As String = "Registry-32"
             vp_ary_servers = Me.Get_Local_Servers()
             ' Get_Local_Servers sets vp_TotalServers as a side effect, and that count is what this
@@ -295,7 +294,6 @@ Partial Public Class MainScr
             Dim a_InstalledInstances() As String = Microsoft.Win32.Registry.LocalMachine. _
             OpenSubKey("SOFTWARE\Microsoft\Microsoft SQL Server"). _
            GetValue("InstalledInstances")
-            Dim NomPC As String = System.Environment.MachineName
 
             For Each inst As String In a_InstalledInstances
                 If inst = "MSSQLSERVER" Then
