@@ -572,20 +572,20 @@ Partial Public Class MainScr
         Dim lenTarget As Int16 = Len(strTarget)
         Dim strSearch As String = Trim(strIn2)
         Dim lenSearch As Int16 = Len(strSearch)
-        Dim strDoesTargetContains As Boolean = False
+        Dim blnTargetContains As Boolean = False
         If lenSearch > 0 Then
             For v As Integer = 1 To lenTarget
                 ' This keeps Mid inside the target. For example, with "ABCDE" and "CD" only start
                 ' positions 1 to 4 are tried, and the match is found at 3.
                 If v <= lenTarget - (lenSearch - 1) Then
                     If strSearch = Mid(strTarget, v, lenSearch) Then  ' is it a match
-                        strDoesTargetContains = True
+                        blnTargetContains = True
                         Exit For
                     End If
                 End If
             Next
         End If
-        Return strDoesTargetContains
+        Return blnTargetContains
 
     End Function
 

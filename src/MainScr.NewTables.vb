@@ -19,7 +19,7 @@ Partial Public Class MainScr
     Private Sub AddNewTables(ByVal cCatalog As String, ByVal cStrData As String, ByVal cStrLog As String, ByVal cDoWhat As String, ByVal cRebuild As Boolean)
         Dim Sqlconn As Microsoft.SqlServer.Management.Common.ServerConnection
         Dim cTable As String
-        Dim cTab1 As Microsoft.SqlServer.Management.Smo.Database
+        Dim cDatabase As Microsoft.SqlServer.Management.Smo.Database
         Dim cDoTable As Boolean
 
 
@@ -59,14 +59,14 @@ Partial Public Class MainScr
                 ' matches no case does nothing and raises no error.
                 Select Case cCatalog
                     Case vp_WhatCatPreFix & "_ProServeOrders"
-                        cTab1 = cOneServer.Databases(cCatalog)
+                        cDatabase = cOneServer.Databases(cCatalog)
                         cTable = "TempPayment"
                         ' Both "A" and "U" create this table when it is missing. An existing table
                         ' is never touched, whatever columns it has. Any other cDoWhat value
                         ' creates nothing.
                         If cDoWhat = "A" Or cDoWhat = "U" Then
                             cDoTable = True
-                            If cTab1.Tables.Contains(cTable) Then
+                            If cDatabase.Tables.Contains(cTable) Then
                                 cDoTable = False
                                 ' vp_TablesDone reports only the latest check. Each later table
                                 ' step resets it to False first, so after the call it reflects the
@@ -78,7 +78,7 @@ Partial Public Class MainScr
                             Dim cIndex As Smo.Index
                             ' TempPayment in the _ProServeOrders catalog has 23 columns and is
                             ' keyed on c_cashid NChar(8).
-                            Dim cNewTable As Smo.Table = New Smo.Table(cTab1, cTable)
+                            Dim cNewTable As Smo.Table = New Smo.Table(cDatabase, cTable)
                             ' Add primary key column and primary key to table
                             Dim cCol1 As Smo.Column = New Smo.Column(cNewTable, "c_cashid")
                             cCol1.DataType = Microsoft.SqlServer.Management.Smo.DataType.NChar(8)
@@ -228,7 +228,7 @@ Partial Public Class MainScr
                             ' the previous name, and nothing is built because cDoTable stays
                             ' False.
                             cTable = "TempDistribution"
-                            If cTab1.Tables.Contains(cTable) Then
+                            If cDatabase.Tables.Contains(cTable) Then
                                 cDoTable = False
                                 vp_TablesDone = True
                             End If
@@ -239,7 +239,7 @@ Partial Public Class MainScr
                             ' Its c_cashid has the same NChar(8) width as TempPayment's key, but
                             ' no foreign key is declared, so the server does not require each
                             ' c_cashid to exist in TempPayment.
-                            Dim cNewTable As Smo.Table = New Smo.Table(cTab1, cTable)
+                            Dim cNewTable As Smo.Table = New Smo.Table(cDatabase, cTable)
                             ' Add primary key column and primary key to table
                             Dim cCol1 As Smo.Column = New Smo.Column(cNewTable, "c_keyid")
                             cCol1.DataType = Microsoft.SqlServer.Management.Smo.DataType.NChar(12)
@@ -311,12 +311,12 @@ Partial Public Class MainScr
                     ' apPrtChecks, then alters apDistribution and Journal, in that order. A
                     ' failure at any step stops the steps after it.
                     Case vp_WhatCatPreFix & "_ProServeGeneral"
-                        cTab1 = cOneServer.Databases(cCatalog)
+                        cDatabase = cOneServer.Databases(cCatalog)
                         cTable = "BusStatus"
                         vp_TablesDone = False
                         If cDoWhat = "A" Or cDoWhat = "U" Then
                             cDoTable = True
-                            If cTab1.Tables.Contains(cTable) Then
+                            If cDatabase.Tables.Contains(cTable) Then
                                 cDoTable = False
                                 vp_TablesDone = True
                             End If
@@ -326,7 +326,7 @@ Partial Public Class MainScr
                             ' BusStatus has 36 columns and is keyed on c_acctno NChar(5). It
                             ' carries thirteen columns from c_curt01 to c_curt13 and twelve from
                             ' c_last01 to c_last12, all numeric(14,2).
-                            Dim cNewTable As Smo.Table = New Smo.Table(cTab1, cTable)
+                            Dim cNewTable As Smo.Table = New Smo.Table(cDatabase, cTable)
                             ' Add primary key column and primary key to table
                             Dim cCol1 As Smo.Column = New Smo.Column(cNewTable, "c_acctno")
                             ' NChar keys are padded with trailing spaces to full width. SQL Server
@@ -503,7 +503,7 @@ Partial Public Class MainScr
                         If cDoWhat = "A" Or cDoWhat = "U" Then
                             cDoTable = True
                             cTable = "apDetails"
-                            If cTab1.Tables.Contains(cTable) Then
+                            If cDatabase.Tables.Contains(cTable) Then
                                 cDoTable = False
                                 vp_TablesDone = True
                             End If
@@ -512,7 +512,7 @@ Partial Public Class MainScr
                             Dim cIndex As Smo.Index
                             ' apDetails has 6 columns and is keyed on c_keyid NChar(12). Its
                             ' c_apnum is NChar(8), and no foreign key ties it to another table.
-                            Dim cNewTable As Smo.Table = New Smo.Table(cTab1, cTable)
+                            Dim cNewTable As Smo.Table = New Smo.Table(cDatabase, cTable)
                             ' Add primary key column and primary key to table
                             Dim cCol1 As Smo.Column = New Smo.Column(cNewTable, "c_keyid")
                             cCol1.DataType = Microsoft.SqlServer.Management.Smo.DataType.NChar(12)
@@ -561,7 +561,7 @@ Partial Public Class MainScr
                         If cDoWhat = "A" Or cDoWhat = "U" Then
                             cDoTable = True
                             cTable = "TrackOrder"
-                            If cTab1.Tables.Contains(cTable) Then
+                            If cDatabase.Tables.Contains(cTable) Then
                                 cDoTable = False
                                 vp_TablesDone = True
                             End If
@@ -569,7 +569,7 @@ Partial Public Class MainScr
                         If cDoTable Then
                             Dim cIndex As Smo.Index
                             ' TrackOrder has 11 columns and is keyed on c_ordno NChar(8).
-                            Dim cNewTable As Smo.Table = New Smo.Table(cTab1, cTable)
+                            Dim cNewTable As Smo.Table = New Smo.Table(cDatabase, cTable)
                             ' Add primary key column and primary key to table
                             Dim cCol1 As Smo.Column = New Smo.Column(cNewTable, "c_ordno")
                             cCol1.DataType = Microsoft.SqlServer.Management.Smo.DataType.NChar(8)
@@ -638,7 +638,7 @@ Partial Public Class MainScr
                         If cDoWhat = "A" Or cDoWhat = "U" Then
                             cDoTable = True
                             cTable = "apPrtChecks"
-                            If cTab1.Tables.Contains(cTable) Then
+                            If cDatabase.Tables.Contains(cTable) Then
                                 cDoTable = False
                                 vp_TablesDone = True
                             End If
@@ -649,7 +649,7 @@ Partial Public Class MainScr
                             ' groups of 40 numbered columns (c_invno, c_invdte, c_invamt, c_paid
                             ' and c_disc), then c_spare1 and c_spare2. Numbering runs from 1 to 40
                             ' in every group, and no group has a column 41.
-                            Dim cNewTable As Smo.Table = New Smo.Table(cTab1, cTable)
+                            Dim cNewTable As Smo.Table = New Smo.Table(cDatabase, cTable)
                             ' Add primary key column and primary key to table
                             Dim cCol1 As Smo.Column = New Smo.Column(cNewTable, "c_cashid")
                             ' The key c_cashid is NChar(10) here, two characters wider than
@@ -1554,7 +1554,7 @@ Partial Public Class MainScr
                         If cDoWhat = "A" Or cDoWhat = "U" Then
                             cDoTable = True
                             cTable = "apDistribution"
-                            If cTab1.Tables.Contains(cTable) Then
+                            If cDatabase.Tables.Contains(cTable) Then
                                 ' For the tables that are altered, "U" still inspects a table that
                                 ' already exists, and only "A" stops once the table is found. The
                                 ' tables that are created are skipped under both values as soon as
@@ -1572,7 +1572,7 @@ Partial Public Class MainScr
                             ' The Table object is the server's table of that name (a new, empty
                             ' one when there is none). The column count read after Refresh
                             ' decides whether anything is queued for Alter.
-                            cTableOne = If(cTab1.Tables(cTable), New Smo.Table(cTab1, cTable))
+                            cTableOne = If(cDatabase.Tables(cTable), New Smo.Table(cDatabase, cTable))
                             cTableOne.Refresh()
                             ' apDistribution gains c_closed only when it has exactly 10 columns.
                             ' Afterwards it has 11, so reruns add nothing. Adding a column to this
@@ -1601,7 +1601,7 @@ Partial Public Class MainScr
                         If cDoWhat = "A" Or cDoWhat = "U" Then
                             cDoTable = True
                             cTable = "Journal"
-                            If cTab1.Tables.Contains(cTable) Then
+                            If cDatabase.Tables.Contains(cTable) Then
                                 If cDoWhat = "A" Then
                                     cDoTable = False
                                     vp_TablesDone = True
@@ -1613,7 +1613,7 @@ Partial Public Class MainScr
                             lModifyTable = False
                             Dim cTableOne As Smo.Table
                             Dim lColCount As Integer
-                            cTableOne = If(cTab1.Tables(cTable), New Smo.Table(cTab1, cTable))
+                            cTableOne = If(cDatabase.Tables(cTable), New Smo.Table(cDatabase, cTable))
                             cTableOne.Refresh()
                             ' The column count is the only marker of Journal's layout. A second
                             ' run sees 15 and changes nothing. A table with 12, 13 or 14 columns,
@@ -1668,13 +1668,13 @@ Partial Public Class MainScr
                     ' only when Vendor is at the exact count below.
                     Case vp_WhatCatPreFix & "_ProServeInventory"
 
-                        cTab1 = cOneServer.Databases(cCatalog)
+                        cDatabase = cOneServer.Databases(cCatalog)
                         cDoTable = False
                         vp_TablesDone = False
                         If cDoWhat = "A" Or cDoWhat = "U" Then
                             cDoTable = True
                             cTable = "Vendor"
-                            If cTab1.Tables.Contains(cTable) Then
+                            If cDatabase.Tables.Contains(cTable) Then
                                 ' As with the other altered tables, "A" stops at an existing
                                 ' Vendor table and "U" goes on to check its column count.
                                 If cDoWhat = "A" Then
@@ -1688,7 +1688,7 @@ Partial Public Class MainScr
                             lModifyTable = False
                             Dim cTableOne As Smo.Table
                             Dim lColCount As Integer
-                            cTableOne = If(cTab1.Tables(cTable), New Smo.Table(cTab1, cTable))
+                            cTableOne = If(cDatabase.Tables(cTable), New Smo.Table(cDatabase, cTable))
                             cTableOne.Refresh()
                             lColCount = cTableOne.Columns.Count
                             ' Vendor follows the same rule with exactly 64 columns. The three
@@ -1728,13 +1728,13 @@ Partial Public Class MainScr
                     ' The _ProGenLedger branch creates only SchDayTimer.
                     Case vp_WhatCatPreFix & "_ProGenLedger"
 
-                        cTab1 = cOneServer.Databases(cCatalog)
+                        cDatabase = cOneServer.Databases(cCatalog)
                         cTable = "SchDayTimer"
                         ' In this branch vp_TablesDone is only ever set to True and never cleared,
                         ' so it keeps the value it had on entry when the table has to be created.
                         If cDoWhat = "A" Or cDoWhat = "U" Then
                             cDoTable = True
-                            If cTab1.Tables.Contains(cTable) Then
+                            If cDatabase.Tables.Contains(cTable) Then
                                 cDoTable = False
                                 vp_TablesDone = True
                             End If
@@ -1744,7 +1744,7 @@ Partial Public Class MainScr
                             ' SchDayTimer has 19 columns and is keyed on c_keyid NChar(4). A
                             ' four-character key allows 10,000 distinct all-digit values, from
                             ' 0000 to 9999.
-                            Dim cNewTable As Smo.Table = New Smo.Table(cTab1, cTable)
+                            Dim cNewTable As Smo.Table = New Smo.Table(cDatabase, cTable)
                             ' Add primary key column and primary key to table
                             Dim cCol1 As Smo.Column = New Smo.Column(cNewTable, "c_keyid")
                             cCol1.DataType = Microsoft.SqlServer.Management.Smo.DataType.NChar(4)

@@ -336,16 +336,16 @@ Partial Public Class MainScr
         ' With no arguments, ManagedComputer looks at the services on the local machine.
         Dim svc As New Microsoft.SqlServer.Management.Smo.Wmi.ManagedComputer()
         Dim ss As Microsoft.SqlServer.Management.Smo.Wmi.Service
-        Dim ssName As Int16 = 0
+        Dim ssNameLen As Int16 = 0
         Dim ssName2 As String = "None"
         For Each ss In svc.Services
             If Me.f_IsThisCharPresent(ss.Name, cSqlServer) = True Then
                 If Me.f_IsThisCharPresent(ss.Name, "MSSQL") = True Then
-                    ssName = Len("MSSQL" & Trim(cSqlServer))
+                    ssNameLen = Len("MSSQL" & Trim(cSqlServer))
                     ' The length cap keeps longer service names out: for SQLEXPRESS, "MSSQL" plus
                     ' the name is 15 characters, so only names under 17 pass, such as the
                     ' 16-character "MSSQL$SQLEXPRESS".
-                    If Len(Trim(ss.Name)) < ssName + 2 Then
+                    If Len(Trim(ss.Name)) < ssNameLen + 2 Then
                         ssName2 = Trim(ss.Name)
                         Exit For
                     End If
