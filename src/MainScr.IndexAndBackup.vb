@@ -401,8 +401,6 @@ Partial Public Class MainScr
 
     Private Sub SetAttach_sp_Way(ByVal cCatalog As String, ByVal cStrData As String, ByVal cStrLog As String)
 
-
-
         MsgBox("Inside spWay")
 
 
@@ -669,7 +667,6 @@ Partial Public Class MainScr
 
     Private Sub f_LoadSystemInfo()
         Dim v_LineData As String = ""
-
 
         ' A missing settings file is first created with the default backup path and a placeholder
         ' date, so the read below always finds a file.
